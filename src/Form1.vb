@@ -52,6 +52,7 @@ Public Class Form1
     Dim m_BLOCK_ON_START As Boolean
 #Region " On Start Up"
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If My.Settings.IsFirstStart = "True" AndAlso TermsAndCondionsForm.ShowDialog() <> DialogResult.OK Then End
         Me.BringToFront()
         Control.CheckForIllegalCrossThreadCalls = False
         m_BLOCK_ON_START = True
