@@ -54,7 +54,6 @@ Public Class Form1
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If My.Settings.IsFirstStart = "True" AndAlso TermsAndCondionsForm.ShowDialog() <> DialogResult.OK Then End
         Me.BringToFront()
-        Control.CheckForIllegalCrossThreadCalls = False
         m_BLOCK_ON_START = True
         Me.Cursor = Cursors.WaitCursor
         Local_strHostName = Dns.GetHostName()
@@ -394,7 +393,7 @@ Public Class Form1
 
                             destinationPath = Environment.GetFolderPath(Environment.SpecialFolder.Startup) & "\TCP_Server.lnk"
                             System.IO.File.Copy(sourcePath, destinationPath)
-                            ListBox1.Items.Add("Auto Start Created  ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+                            ListBox1.Invoke(Sub() ListBox1.Items.Add("Auto Start Created  ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
                         End If
 
                     End If
@@ -404,7 +403,7 @@ Public Class Form1
 
 
         Catch ex As Exception
-            ListBox1.Items.Add("Create Auto Start failed           1152  ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+            ListBox1.Invoke(Sub() ListBox1.Items.Add("Create Auto Start failed           1152  ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
 
             Update_Log("Error 4. Could not create auto start.    " & ex.ToString)
         End Try
@@ -426,17 +425,19 @@ Public Class Form1
     End Sub
 
     Private Sub Hosting_Port()
+        Dim Server As TcpListener = Nothing
+        Dim client As TcpClient = Nothing
         Try
             Dim Fore As Integer
             Dim Aft As Integer
             Dim Fore_2 As Integer
             Dim Aft_2 As Integer
-            Dim Server As TcpListener = New TcpListener(IPAddress.Parse(Local_IP_Address), 5433) ' 5433
+            Server = New TcpListener(IPAddress.Parse(Local_IP_Address), 5433) ' 5433
             Server.Start()
-            Button5.Enabled = False
-            TextBox2.Enabled = False
+            Button5.Invoke(Sub() Button5.Enabled = False)
+            TextBox2.Invoke(Sub() TextBox2.Enabled = False)
 
-            Dim client As TcpClient = Server.AcceptTcpClient
+            client = Server.AcceptTcpClient
             Dim stream As NetworkStream = client.GetStream
 
             Dim ReadByte(0) As Byte
@@ -447,24 +448,24 @@ Public Class Form1
                 ' Incoming message may be larger than the buffer size.
                 Dim ByteData As Byte() = New [Byte](client.ReceiveBufferSize) {}
                 Do
-                    numberOfBytesRead = stream.Read(ByteData, 0, client.ReceiveBufferSize)
+                    numberOfBytesRead = stream.Read(ByteData, 0, ByteData.Length)
                     If Aft_2 = 0 Then
+                        ReDim Preserve ReadByte(Fore_2 + numberOfBytesRead - 1)
                         For Fore = 0 To numberOfBytesRead - 1
-                            ReDim Preserve ReadByte(Fore_2)
                             ReadByte(Fore_2) = ByteData(Fore)
                             Fore_2 = Fore_2 + 1
                         Next
                         Aft_2 = Aft_2 + 1
                     Else
                         Fore_2 = ReadByte.Count
+                        ReDim Preserve ReadByte(Fore_2 + numberOfBytesRead - 1)
                         For Fore = 0 To numberOfBytesRead - 1
-                            ReDim Preserve ReadByte(Fore_2)
                             ReadByte(Fore_2) = ByteData(Fore)
                             Fore_2 = Fore_2 + 1
                         Next
                         Aft_2 = Aft_2 + 1
                     End If
-                Loop While stream.DataAvailable
+                Loop While numberOfBytesRead > 0
 
             End If
 
@@ -489,11 +490,13 @@ Public Class Form1
             Dim INS_Len As String = ""
             INS_Len = Mid(Insctruction, 31, 10)
 
-            ListBox1.Items.Add("Request has arrived            1137---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+            ListBox1.Invoke(Sub() ListBox1.Items.Add("Request has arrived            1137---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
 
-            If Instruction_Str = "SAVE-IMAGE--------------------" Then
+            If CType(client.Client.RemoteEndPoint, IPEndPoint).Address.ToString <> Exteral_IP_Address Then
+                ' Not from the client device chosen in the settings: nothing is done for it.
+            ElseIf Instruction_Str = "SAVE-IMAGE--------------------" Then
                 Add_Image_Record(img_Bytes, INS_Len)
-                ListBox1.Items.Add("Image sent to database.            1149 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+                ListBox1.Invoke(Sub() ListBox1.Items.Add("Image sent to database.            1149 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
 
             ElseIf Instruction_Str = "TEXT--------------------------" Then
 
@@ -501,24 +504,24 @@ Public Class Form1
 
                 Dim ret_bool As Boolean = Send_Server_Found()
                 If ret_bool = True Then
-                    ListBox1.Items.Add("Client found Server.            1198 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+                    ListBox1.Invoke(Sub() ListBox1.Items.Add("Client found Server.            1198 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
                 Else
-                    ListBox1.Items.Add("Client did Not find Server.            1200 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+                    ListBox1.Invoke(Sub() ListBox1.Items.Add("Client did Not find Server.            1200 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
                 End If
             ElseIf Instruction_Str = "REQUEST-GET-ALL-CLIENTS-------" Then
-                ListBox1.Items.Add("Request for all clients            1208 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+                ListBox1.Invoke(Sub() ListBox1.Items.Add("Request for all clients            1208 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
                 Get_Client_Data()
                 m_DataSetAsByteArrary = CompressData(m_objDataSet)
                 Client_Send_DataSet()
-                ListBox1.Items.Add("All clients sent to client device             1216 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+                ListBox1.Invoke(Sub() ListBox1.Items.Add("All clients sent to client device             1216 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
 
             ElseIf Instruction_Str = "DATA--------------------------" Then
-                m_objDataSet = DecompressData(img_Bytes)
+                m_objDataSet = If(DecompressData(img_Bytes), m_objDataSet)
 
             ElseIf Instruction_Str = "UPDATE-CLIENT-DETAILS---------" Then
                 Dim ClientData As String = System.Text.Encoding.ASCII.GetString(img_Bytes)
                 Update_Clients_Record(ClientData, INS_Len)
-                ListBox1.Items.Add("Client details updated.             1258 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+                ListBox1.Invoke(Sub() ListBox1.Items.Add("Client details updated.             1258 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
             End If
 
             stream.Flush()
@@ -531,11 +534,14 @@ Public Class Form1
 
             Create_Auto_Start()
 
-            ListBox1.Items.Add("Server Waiting            1448  host  ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+            ListBox1.Invoke(Sub() ListBox1.Items.Add("Server Waiting            1448  host  ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
             Start_Server("Host")
 
         Catch ex As Exception
             Update_Log("Error 5. Host Listener fault.    " & ex.ToString)
+            If client IsNot Nothing Then client.Close()
+            If Server IsNot Nothing Then Server.Stop()
+            If client IsNot Nothing Then Start_Server("Host")
         End Try
 
     End Sub
@@ -578,13 +584,13 @@ Public Class Form1
         Dim IntegerParsed = Int32.Parse(String_len_str_Temp)
 
 
-        PictureBox1.SizeMode = PictureBoxSizeMode.Zoom
+        PictureBox1.Invoke(Sub() PictureBox1.SizeMode = PictureBoxSizeMode.Zoom)
         Dim ms As New MemoryStream()
         ms = New MemoryStream(ImageArr_bytes, 0, ImageArr_bytes.Count - 1)
         Dim returnImage As Bitmap = Image.FromStream(ms, True)
 
-        PictureBox1.Image = returnImage
-        PictureBox1.Refresh()
+        PictureBox1.Invoke(Sub() PictureBox1.Image = New Bitmap(returnImage))
+        PictureBox1.Invoke(Sub() PictureBox1.Refresh())
         ms.Close()
         ms.Dispose()
 
@@ -656,7 +662,7 @@ Public Class Form1
 
 
         Application.DoEvents()
-        Me.Focus()
+        Me.Invoke(Sub() Me.Focus())
     End Sub
 
     Private Sub Update_Clients_Record(ByVal UpdateData As String, ByVal InstructionData As String)
@@ -735,6 +741,7 @@ Public Class Form1
             Selected_Client_Struct.fldAptEmail = False
         End If
 
+        RichTextBox1.Invoke(Sub()
         RichTextBox1.AppendText(Selected_Client_Struct.fldClientID & vbNewLine)
         RichTextBox1.AppendText(Selected_Client_Struct.fldFirstName & vbNewLine)
         RichTextBox1.AppendText(Selected_Client_Struct.fldLastName & vbNewLine)
@@ -753,6 +760,7 @@ Public Class Form1
         RichTextBox1.AppendText(Selected_Client_Struct.fldMailing & vbNewLine)
         RichTextBox1.AppendText(Selected_Client_Struct.fldDoNotPostalMail & vbNewLine)
         RichTextBox1.AppendText(Selected_Client_Struct.fldAptEmail & vbNewLine)
+        End Sub)
 
 
         Try
@@ -791,7 +799,7 @@ Public Class Form1
         End Try
 
 
-        Me.Focus()
+        Me.Invoke(Sub() Me.Focus())
     End Sub
 
     Private Sub Update_Clients_Recordxxxxxxxxx(ByVal UpdateData As String, ByVal InstructionData As String)
@@ -852,13 +860,13 @@ Public Class Form1
 
         Exists = Ping_Host(Exteral_strHostName)
         If Exists = False Then
-            ListBox1.Items.Add("Error 27 - The Client cannot be found. get Client data canceled ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+            ListBox1.Invoke(Sub() ListBox1.Items.Add("Error 27 - The Client cannot be found. get Client data canceled ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
             Exit Sub
         End If
 
         Try
 
-            Dim client As New TcpClient                                          'The client will be sending data.
+            Using client As New TcpClient                                          'The client will be sending data.
 
             client.Connect(Exteral_IP_Address, Send_portNumberINT)
             Dim stream As NetworkStream = client.GetStream()
@@ -892,22 +900,23 @@ Public Class Form1
 
             Else
                 If Not stream.CanRead Then
-                    ListBox1.Items.Add("cannot write data from the stream             2324 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+                    ListBox1.Invoke(Sub() ListBox1.Items.Add("cannot write data from the stream             2324 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
                     client.Close()
 
                 ElseIf Not stream.CanWrite Then
 
-                    ListBox1.Items.Add("cannot read data from the stream            2334 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+                    ListBox1.Invoke(Sub() ListBox1.Items.Add("cannot read data from the stream            2334 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
                     client.Close()
 
                 End If
             End If
+            End Using
 
         Catch ex As Exception
-            ListBox1.Items.Add(" Error             2350 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString & ex.ToString)
+            ListBox1.Invoke(Sub() ListBox1.Items.Add(" Error             2350 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString & ex.ToString))
             Update_Log("Error 8. Cannot send client Dataset.    " & ex.ToString)
         End Try
-        Me.Focus()
+        Me.Invoke(Sub() Me.Focus())
     End Sub
 
 #End Region
@@ -923,7 +932,7 @@ Public Class Form1
             Return False
         End If
         Try
-            Dim client As New TcpClient                                          'The client will be sending data.
+            Using client As New TcpClient                                          'The client will be sending data.
             client.Connect(Exteral_IP_Address, Send_portNumberINT)
 
             Dim stream As NetworkStream = client.GetStream()
@@ -938,20 +947,21 @@ Public Class Form1
 
             Else
                 If Not stream.CanRead Then
-                    ListBox1.Items.Add("cannot write data from the stream           2433 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+                    ListBox1.Invoke(Sub() ListBox1.Items.Add("cannot write data from the stream           2433 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
                     client.Close()
 
                 ElseIf Not stream.CanWrite Then
 
-                    ListBox1.Items.Add("cannot read data from the stream            2443---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
+                    ListBox1.Invoke(Sub() ListBox1.Items.Add("cannot read data from the stream            2443---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString))
                     client.Close()
                 End If
 
             End If
+            End Using
             SendResult = True
         Catch ex As Exception
 
-            ListBox1.Items.Add(" Error            2462 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString & ex.ToString)
+            ListBox1.Invoke(Sub() ListBox1.Items.Add(" Error            2462 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString & ex.ToString))
             Update_Log("Error 9. Send Server Not found.    " & ex.ToString)
         End Try
 
@@ -986,7 +996,8 @@ Public Class Form1
 
             Return Serialized ' Return the serialized DataSet
 
-        Catch
+        Catch ex As Exception
+            Update_Log("Error 11. Cannot compress the dataset.    " & ex.ToString)
             Return Nothing
 
         End Try
@@ -1004,7 +1015,7 @@ Public Class Form1
 
             ' Create a new DataSet and read the Compressed Stream
             Dim ds As DataSet = New DataSet()
-            ds.ReadXml(CompStream, XmlReadMode.ReadSchema)
+            ds.ReadXml(CompStream, XmlReadMode.InferSchema)
 
             ' Release the Compressed Stream
             CompStream.Close()
@@ -1014,7 +1025,8 @@ Public Class Form1
 
             Return ds   ' Return the Decompressed Dataset
 
-        Catch
+        Catch ex As Exception
+            Update_Log("Error 12. Cannot decompress the dataset.    " & ex.ToString)
             Return Nothing
 
         End Try
@@ -1157,7 +1169,7 @@ Public Class Form1
             End If
         End Try
 
-        Me.Focus()
+        Me.Invoke(Sub() Me.Focus())
         m_Error_Found = False
     End Sub
 

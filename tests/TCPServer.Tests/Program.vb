@@ -12,6 +12,8 @@ Public Class RunningProgram
     Private Shared Function StartUiThread() As Control
         Dim marshal As Control = Nothing
         Dim ready As New ManualResetEvent(False)
+        ' Any control touched from another thread than the one that made it then throws.
+        Control.CheckForIllegalCrossThreadCalls = True
         Dim ui As New Thread(Sub()
                                  marshal = New Control()
                                  marshal.CreateControl()
@@ -97,6 +99,17 @@ Public Class RunningProgram
             If DateTime.Now > until Then Throw New TimeoutException("Condition not met in " & seconds & " s.")
             Thread.Sleep(50)
         Loop
+    End Sub
+
+    ' Sends a request as the client device does, but from the local address given and in two writes a moment apart.
+    Public Shared Sub SendInTwoParts(source As String, instruction As String, text As String, data As Byte())
+        Dim message As Byte() = Encoding.ASCII.GetBytes(instruction.PadRight(30, "-"c) & CStr(text.Length).PadRight(10, "-"c) & text).Concat(data).ToArray()
+        Using connection As New TcpClient(New IPEndPoint(IPAddress.Parse(source), 0))
+            connection.Connect("127.0.0.1", 5433)
+            connection.GetStream().Write(message, 0, message.Length \ 2)
+            Thread.Sleep(500)
+            connection.GetStream().Write(message, message.Length \ 2, message.Length - message.Length \ 2)
+        End Using
     End Sub
 
     Public Shared Function LogText() As String

@@ -55,14 +55,30 @@ Public Class RequestTests
     End Sub
 
     <Fact>
+    Public Sub RequestThatFails_IsLoggedAndTheNextRequestIsServed()
+        Dim faults As Integer = Split(RunningProgram.LogText(), "Error 5.").Length
+        Send("127.0.0.1", "SAVE-IMAGE", "")
+        RunningProgram.WaitFor(Function() Split(RunningProgram.LogText(), "Error 5.").Length > faults)
+        ' The failed listener is closed and a new one takes its place.
+        Thread.Sleep(1000)
+        RunningProgram.WaitFor(Function() RunningProgram.Listening("127.0.0.1"))
+        Dim answer As Byte() = Nothing
+        Program.Serve(Sub() answer = Ask("127.0.0.1", "FIND-SERVER"))
+        Assert.Equal("SERVER-FOUND----------------------------", Encoding.ASCII.GetString(answer))
+    End Sub
+
+    <Fact>
     Public Sub Data_ReplacesTheServersDataSet()
         Dim sent As New DataSet
         sent.Tables.Add("tblThings").Columns.Add("fldName")
-        sent.Tables(0).Rows.Add("Comb")
-        sent.Tables(0).Rows.Add("Brush")
+        sent.Tables(0).Columns.Add("fldPrice", GetType(Decimal))
+        sent.Tables(0).Rows.Add("Comb", 2.5D)
+        sent.Tables(0).Rows.Add("Brush", 4D)
         Program.Serve(Sub() Send("127.0.0.1", "DATA", "", Compress(sent)))
         Dim held As DataSet = CType(Program.Field("m_objDataSet"), DataSet)
         Assert.Equal({"Comb", "Brush"}, held.Tables("tblThings").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("fldName"))).ToArray())
+        ' The types that the message's own schema names are not built: the data is read as text.
+        Assert.Equal(GetType(String), held.Tables("tblThings").Columns("fldPrice").DataType)
     End Sub
 
     <Fact>
@@ -93,13 +109,26 @@ Public Class RequestTests
         Dim row As DataRow = Sql("SELECT fldWidth, fldHeight, fldCategory, fldDate, hex(fldPicture) AS fldHex FROM tblPictures WHERE fldClientID = @p0", 5).Rows.Cast(Of DataRow)().Single()
         Assert.Equal({"40", "30", "Default", DateTime.Today.ToString("yyyy-MM-dd")}, {row(0), row(1), row(2), row(3)}.Select(Function(v) v.ToString()).ToArray())
         Assert.StartsWith(BitConverter.ToString(picture).Replace("-", ""), CStr(row("fldHex")))
+
+        ' A photo of over a megabyte that reaches the server in two parts is stored whole.
+        Using bitmap As New Bitmap(600, 600), memory As New MemoryStream
+            bitmap.Save(memory, Imaging.ImageFormat.Bmp)
+            picture = memory.ToArray()
+        End Using
+        Program.Serve(Sub() RunningProgram.SendInTwoParts("127.0.0.1", "SAVE-IMAGE", "6^Bea^", picture))
+        Assert.InRange(CInt(Sql("SELECT length(fldPicture) FROM tblPictures WHERE fldClientID = @p0", 6).Rows(0)(0)), picture.Length, picture.Length + 2)
     End Sub
 
     <Fact>
     Public Sub UpdateClientDetails_WritesTheFieldsInTheirPlaces()
         Sql("DELETE FROM tblClients")
         Sql("INSERT INTO tblClients (fldClientID, fldFirstName, fldAddress2, fldInactive) VALUES (@p0, @p1, @p2, 0)", 9, "Old", "Flat 2")
-        Program.Serve(Sub() Send("127.0.0.1", "UPDATE-CLIENT-DETAILS", "9^Anna^Smith^555-1234^anna@example.com^1 Main St^^Springfield^IL^62701^F^True^False^True^False^True^"))
+        Dim details As String = "^Smith^555-1234^anna@example.com^1 Main St^^Springfield^IL^62701^F^True^False^True^False^True^"
+        ' Another machine than the client device in the settings changes nothing.
+        Program.Serve(Sub() RunningProgram.SendInTwoParts("127.0.0.9", "UPDATE-CLIENT-DETAILS", "9^Eve" & details, {}))
+        Assert.Equal("Old", CStr(Sql("SELECT fldFirstName FROM tblClients WHERE fldClientID = @p0", 9).Rows(0)(0)))
+
+        Program.Serve(Sub() Send("127.0.0.1", "UPDATE-CLIENT-DETAILS", "9^Anna" & details))
 
         Dim row As DataRow = Sql("SELECT * FROM tblClients WHERE fldClientID = @p0", 9).Rows(0)
         Dim fields As String() = {"fldFirstName", "fldLastName", "fldCellPhone", "fldEMail", "fldAddress", "fldAddress2", "fldCity", "fldState", "fldZip", "fldSex", "fldCellEmail", "fldAptSMS", "fldDoNotCall", "fldMailing", "fldDoNotPostalMail", "fldAptEmail"}
