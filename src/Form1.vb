@@ -215,7 +215,7 @@ Public Class Form1
             Else
                 ComboBox2.SelectedItem = Exteral_strHostName
             End If
-            Dim Exists As Boolean = My.Computer.Network.Ping(Exteral_strHostName).ToString()
+            Dim Exists As Boolean = My.Computer.Network.Ping(Exteral_strHostName)
 
             If Exists = False Then
                 ListBox1.Items.Add("Server Not found             422 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
@@ -278,7 +278,7 @@ Public Class Form1
             Send_portNumberINT = 5432
             Send_portNumberSTR = "5432"
 
-            Dim Exists As Boolean = My.Computer.Network.Ping(Exteral_strHostName).ToString()
+            Dim Exists As Boolean = My.Computer.Network.Ping(Exteral_strHostName)
 
             If Exists = False Then
                 ListBox1.Items.Add("Server Not found            545 ---  " & DateTime.Now.ToLongDateString & "      " & DateTime.Now.ToLongTimeString)
@@ -1161,7 +1161,7 @@ Public Class Form1
                     G_Class.String1 = cCD.fldFirstName
                     G_Class.String2 = cCD.fldLastName
                     G_Class.String3 = cCD.fldCellPhone
-                    G_Class.String4 = CInt(cCD.fldClientID.ToString)
+                    G_Class.String4 = cCD.fldClientID.ToString
                     GeneralClass_Collection.Add(G_Class)
                     ClientDetails_Collection.Add(cCD)
 
