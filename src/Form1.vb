@@ -249,11 +249,9 @@ Public Class Form1
         Dim ip As IPHostEntry = Dns.GetHostEntry(myHost)
         Dim IPADDRESS As String = ""
         For Each hostAddress As IPAddress In ip.AddressList
-            Dim strIpAddress As String
             If hostAddress.AddressFamily = AddressFamily.InterNetwork Then
                 'Return the first IPv4 address.
-                strIpAddress = hostAddress.ToString()
-                IPADDRESS = strIpAddress
+                IPADDRESS = hostAddress.ToString()
                 Exit For
             End If
         Next
@@ -585,8 +583,7 @@ Public Class Form1
 
 
         PictureBox1.Invoke(Sub() PictureBox1.SizeMode = PictureBoxSizeMode.Zoom)
-        Dim ms As New MemoryStream()
-        ms = New MemoryStream(ImageArr_bytes, 0, ImageArr_bytes.Count - 1)
+        Dim ms As New MemoryStream(ImageArr_bytes, 0, ImageArr_bytes.Count - 1)
         Dim returnImage As Bitmap = Image.FromStream(ms, True)
 
         PictureBox1.Invoke(Sub() PictureBox1.Image = New Bitmap(returnImage))
@@ -876,11 +873,10 @@ Public Class Form1
                 Dim Aft As Integer
                 'STEP 1  ----ADD Instruction-----
                 Dim Instruction As String = "RETURNING-ALL-CLIENTS-------------------"
-                Dim imgByte_ As Byte() = m_DataSetAsByteArrary
                 m_InstructionBytes = System.Text.Encoding.ASCII.GetBytes(Instruction)
 
                 'STEP 2 Setup combined array
-                Dim Len As Integer = m_InstructionBytes.Length + imgByte_.Length
+                Dim Len As Integer = m_InstructionBytes.Length + m_DataSetAsByteArrary.Length
                 Dim mergedArray As Byte() = New Byte(Len - 1) {}
                 'Copy instruction to new array 
                 m_InstructionBytes.CopyTo(mergedArray, 0)
@@ -888,7 +884,7 @@ Public Class Form1
                 Aft = 0
                 'STEP 3 Copy Message array to mergedArray
                 For Fore = m_InstructionBytes.Length To mergedArray.Count - 1
-                    mergedArray(Fore) = imgByte_(Aft)
+                    mergedArray(Fore) = m_DataSetAsByteArrary(Aft)
                     Aft = Aft + 1
                 Next Fore
 
